@@ -76,6 +76,7 @@ Public Class vInstAdDep_S1
         log("Welcome to iAD...")
         log("Defining...")
         Dim DEPDIR As String = "c:\cgui\autostart"
+        Dim DLSERVER As String = If(Environment.GetEnvironmentVariable("CGUI_DLSERVER"), "https://downloads.example")
         log("Checking for existing files..")
         Try
             log("Catcher enabled.")
@@ -90,7 +91,7 @@ Public Class vInstAdDep_S1
                         log("Downloading files...0 of 3...File already exists!")
                         inc(10)
                     Else
-                        My.Computer.Network.DownloadFile("https://downloads.example/instadl/ai/cgui/cguiwp32/v1.0.5%20dev/cguiwp32.exe", "c:\cgui\autostart\cguiwp32.exe")
+                        My.Computer.Network.DownloadFile(DLSERVER & "/instadl/ai/cgui/cguiwp32/v1.0.5%20dev/cguiwp32.exe", "c:\cgui\autostart\cguiwp32.exe")
                     End If
                     log("Downloading files...1 of 3")
                     inc(10)
@@ -98,7 +99,7 @@ Public Class vInstAdDep_S1
                         log("Downloading files...1 of 3...File already exists!")
                         inc(10)
                     Else
-                        My.Computer.Network.DownloadFile("http://downloads.example/instadl/ai/cgui/cguiwp32/def/wp32.png", "c:\cgui\wp32.png")
+                        My.Computer.Network.DownloadFile(DLSERVER & "/instadl/ai/cgui/cguiwp32/def/wp32.png", "c:\cgui\wp32.png")
                         inc(10)
                     End If
                     log("Downloading files...2 of 3")
@@ -107,7 +108,7 @@ Public Class vInstAdDep_S1
                         log("Downloading files...2 of 3...File already exists!")
                         inc(10)
                     Else
-                        My.Computer.Network.DownloadFile("https://downloads.example/instadl/ai/cgui/cguiupd/infdev/v1.0.3/1620/CGUIUPD.exe", "c:\cgui\CGUIUPD.exe")
+                        My.Computer.Network.DownloadFile(DLSERVER & "/instadl/ai/cgui/cguiupd/infdev/v1.0.3/1620/CGUIUPD.exe", "c:\cgui\CGUIUPD.exe")
                         inc(10)
                     End If
                     log("Downloading files...3 of 3")
@@ -117,7 +118,7 @@ Public Class vInstAdDep_S1
                         log("Downloading files...3 of 3...File already exists!")
                         inc(10)
                     Else
-                        My.Computer.Network.DownloadFile("https://downloads.example/instadl/ai/cgui/cguimd/v0.0.1/1844/CGUIMD.exe", "c:\cgui\CGUIMD.exe")
+                        My.Computer.Network.DownloadFile(DLSERVER & "/instadl/ai/cgui/cguimd/v0.0.1/1844/CGUIMD.exe", "c:\cgui\CGUIMD.exe")
                         inc(10)
                     End If
                     If My.Computer.FileSystem.FileExists("c:\cgui\wp32.png") Then

@@ -109,7 +109,7 @@ Public Class virtualBSTRAP
             cs("Checking network connectivity...")
             If My.Computer.Network.IsAvailable = True Then
                 cs("Checking internet connectivity...")
-                If My.Computer.Network.Ping("www.google.com") Then
+                If My.Computer.Network.Ping(If(Environment.GetEnvironmentVariable("CGUI_PINGHOST"), "www.google.com")) Then
                     cs("Connected to the internet...")
                 Else
                     cs("Connected, No internet.")
@@ -209,7 +209,7 @@ Public Class virtualBSTRAP
         ' If the inf folder is missing, this step is skipped without changing progress.
         If My.Computer.FileSystem.DirectoryExists("c:\cgui\inf") Then
             Dim IsCat As Boolean = False
-            If My.Computer.FileSystem.FileExists("C:\cgui\inf\cat.inf") Then
+            If My.Computer.FileSystem.FileExists("c:\cgui\inf\cat.inf") Then
                 inc(100)
             Else
                 Try
