@@ -10,8 +10,8 @@ Public Class vInstAdDep_S1
 
     Function IncreaseProgress(ByVal prog As Integer)
         Try
-            ProgressBar1.Increment(prog)
             Form1.IncreaseProgress(prog)
+            ProgressBar1.Increment(prog)
             Return True
         Catch ex As Exception
             Return False
@@ -20,8 +20,8 @@ Public Class vInstAdDep_S1
 
     Function inc(ByVal prog As Integer)
         Try
-            ProgressBar1.Increment(prog)
             Form1.IncreaseProgress(prog)
+            ProgressBar1.Increment(prog)
             Return True
         Catch ex As Exception
             Return False
@@ -31,7 +31,7 @@ Public Class vInstAdDep_S1
     Function log(ByVal rep As String)
         Try
             curstat.AppendText(Environment.NewLine & rep)
-            Form1.reportback("[vUpdUSRlist] " & rep)
+            Form1.reportback("[vInstAdDep_S1] " & rep)
             Return True
         Catch ex As Exception
             Return False
@@ -46,7 +46,7 @@ Public Class vInstAdDep_S1
     ''''''''''''''''''''
     Function curinstprogress(ByVal rep As String)
         Try
-            Form1.reportback("[vUpdUSRlist] " & rep)
+            Form1.reportback("[vInstAdDep_S1] " & rep)
             Return True
         Catch ex As Exception
             Return False
@@ -128,7 +128,8 @@ Public Class vInstAdDep_S1
                     Else
                     End If
                 Catch ex As Exception
-
+                    log("Downloading files...failed! " & ex.Message)
+                    finishout.Start()
                 End Try
             Else
                 'Folder Not Found: creating directories...

@@ -39,7 +39,7 @@ Public Class vInstaller
         Try
 
 
-            Form1.reportback("[vUpdUSRlist] " & rep)
+            Form1.reportback("[vInstaller] " & rep)
             Return True
 
         Catch ex As Exception
@@ -57,7 +57,7 @@ Public Class vInstaller
 
         Try
 
-            Form1.reportback("[vUpdUSRlist] " & rep)
+            Form1.reportback("[vInstaller] " & rep)
             Return True
 
         Catch ex As Exception
@@ -221,10 +221,9 @@ Public Class vInstaller
         curinstprogress("[CGUI] [SetupZ3] [CVI] 80% complete.")
         IncreaseProgress(10)
         Try
-            ' If this write fails, setup carries on and still reports 100% complete.
             My.Computer.FileSystem.WriteAllBytes(instfl, My.Resources.CoreGUI_PRIV, False)
         Catch ex As Exception
-
+            Throw
         End Try
 
         curinstprogress("[CGUI] [SetupZ3] [CVI] 100% complete.")
@@ -240,14 +239,14 @@ Public Class vInstaller
         curinstprogress("[CGUI] [SetupZ3] [LM] Copying installation files...")
 
         inc(20)
-        copyfiles()
-        inc(20)
-
-        curinstprogress("[CGUI] [SetupZ3] [LM] Updating Registry Entries...")
-
-        inc(20)
-
         Try
+            copyfiles()
+            inc(20)
+
+            curinstprogress("[CGUI] [SetupZ3] [LM] Updating Registry Entries...")
+
+            inc(20)
+
             curinstprogress("[CGUI] [SetupZ3] [LM] Please wait...")
             IncreaseProgress(ProgressBar1.Maximum - ProgressBar1.Value)
 
@@ -283,11 +282,9 @@ Public Class vInstaller
 
         Else
             Timer1.Tag = Timer1.Tag + 1
+            curinstprogress("[CGUI] [SetupZ3] [T1] Still preparing...")
 
         End If
-
-        ' This also runs on the final tick, after instEveryone has returned.
-        curinstprogress("[CGUI] [SetupZ3] [T1] Still preparing...")
 
     End Sub
     Private Sub simmerdown_Tick(sender As Object, e As EventArgs) Handles simmerdown.Tick

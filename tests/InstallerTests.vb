@@ -95,6 +95,28 @@ Public Class CoreInstallTests
             Assert.True(Directory.Exists(folder), folder)
         Next
     End Sub
+
+    <Theory>
+    <InlineData("c:\cgui\coregui.exe")>
+    <InlineData("c:\cgui\inst\vr.cgui")>
+    Sub ReportsAFileItCannotWriteAndCloses(blocked As String)
+        InFreshFolder()
+        Directory.CreateDirectory("c:\cgui")
+        Directory.CreateDirectory(blocked)
+        Dim boxes As Integer = 0
+        OnUiThread(Sub()
+                       Dim answer As New Timer() With {.Interval = 200, .Enabled = True}
+                       AddHandler answer.Tick, Sub()
+                                                   For Each box In Application.OpenForms.OfType(Of Form)().Where(Function(f) f.Modal AndAlso TypeOf f IsNot vInstaller).ToList()
+                                                       boxes += 1
+                                                       box.Close()
+                                                   Next
+                                               End Sub
+                       Call New vInstaller().ShowDialog()
+                   End Sub)
+        Assert.Equal(1, boxes)
+        Assert.False(File.Exists("c:\cgui\inst\ist.cgui"))
+    End Sub
 End Class
 
 Public Class AdditionalDependenciesTests
@@ -114,22 +136,21 @@ Public Class AdditionalDependenciesTests
         Assert.Equal(File.ReadAllBytes(served & "cguiwp32/def/wp32.png"), File.ReadAllBytes("c:\cgui\wp32.png"))
         Assert.Equal(File.ReadAllBytes(served & "cguimd/v0.0.1/1844/CGUIMD.exe"), File.ReadAllBytes("c:\cgui\CGUIMD.exe"))
         Assert.Equal("kept", File.ReadAllText("c:\cgui\CGUIUPD.exe"))
-        Assert.Contains("[vUpdUSRlist] Downloading files...2 of 3...File already exists!", log)
-        Assert.Contains("[vUpdUSRlist] Downloading files...complete!", log)
+        Assert.Contains("[vInstAdDep_S1] Downloading files...2 of 3...File already exists!", log)
+        Assert.Contains("[vInstAdDep_S1] Downloading files...complete!", log)
     End Sub
 
     <Fact>
-    Sub WithoutTheServerNothingIsDownloadedAndItStaysOpen()
+    Sub WithoutTheServerItReportsTheFailureAndCloses()
         InFreshFolder()
-        Dim closing As Boolean = True
+        Dim log As String = Nothing
         Environment.SetEnvironmentVariable("CGUI_DLSERVER", "http://127.0.0.1:" & FreePort())
         OnUiThread(Sub()
-                       Dim form As New vInstAdDep_S1()
-                       form.iAD()
-                       closing = form.finishout.Enabled
+                       Call New vInstAdDep_S1().ShowDialog()
+                       log = MainWindow().reportlog.Text
                    End Sub)
         Environment.SetEnvironmentVariable("CGUI_DLSERVER", Nothing)
-        Assert.False(closing)
+        Assert.Contains("[vInstAdDep_S1] Downloading files...failed! ", log)
         Assert.True(Directory.Exists("c:\cgui\autostart"))
         Assert.False(File.Exists("c:\cgui\autostart\cguiwp32.exe"))
         Assert.False(File.Exists("c:\cgui\wp32.png"))
