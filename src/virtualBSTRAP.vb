@@ -32,14 +32,12 @@ Public Class virtualBSTRAP
     End Function
     Function cs(op As String)
         curstat.Text = op
-        Dim meow As String = "[cs] " + op
-        log(meow)
+        log("[cs] " + op)
         Return True
     End Function
     Function pc(op As String)
         POSTCODE.Text = op
-        Dim meow As String = "[pc] " + op
-        log(meow)
+        log("[pc] " + op)
         Return True
     End Function
     Function log(rep As String)
