@@ -206,7 +206,6 @@ Public Class virtualBSTRAP
         cs("Verifying IsCatHere")
         ' If the inf folder is missing, this step is skipped without changing progress.
         If My.Computer.FileSystem.DirectoryExists("c:\cgui\inf") Then
-            Dim IsCat As Boolean = False
             If My.Computer.FileSystem.FileExists("c:\cgui\inf\cat.inf") Then
                 inc(100)
             Else
