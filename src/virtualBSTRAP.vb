@@ -166,8 +166,8 @@ Public Class virtualBSTRAP
         Dim varray() As String = {vroot, vroot & "\aps", vroot & "\events", vroot & "\inf", vroot & "\inst", vroot & "\wallpapers", vpath, vprog & "bstrap", vprog & "f1", vprog & "f1\dock", vprog & "f1\dock\policy", vprog & "OnlineUpdates", vprog & "tasklistz", vprog & "coresettings", vprog & "themeEngine", vprog & "MyCloudLillith", vprog & "CLPEnterprise", vprog & "AutomaticUpdates", vprog & "\f1\dock\", vprog & "\f1\dock\policy"}
         For i = 0 To varray.Length - 1
             Form1.ResetProgress()
-            cs("[BSTRAP] [initFS] Checking " & varray(i).ToString)
-            Debug.WriteLine("[bstrap] [initFS] Checking " & varray(i).ToString)
+            cs("[BSTRAP] [initFS] Checking " & varray(i))
+            Debug.WriteLine("[bstrap] [initFS] Checking " & varray(i))
             If My.Computer.FileSystem.DirectoryExists(varray(i)) Then
                 ' Each entry resets the bar and fills it to 100 on its own.
                 inc(100)
@@ -176,7 +176,7 @@ Public Class virtualBSTRAP
                     My.Computer.FileSystem.CreateDirectory(varray(i))
                     inc(100)
                 Catch ex As Exception
-                    cs("Failure updating " + varray(i).ToString)
+                    cs("Failure updating " + varray(i))
                 End Try
             End If
         Next
@@ -215,7 +215,7 @@ Public Class virtualBSTRAP
                     My.Computer.FileSystem.WriteAllText("c:\cgui\inf\cat.inf", "setup.exe" & Environment.NewLine & "uninst.exe", True)
                     inc(100)
                 Catch ex As Exception
-                    log("[BSTRAP] [initFS] IsCatHere encountered an error whilst updating information file, the specific error occurred:" & Environment.NewLine & ex.Message.ToString)
+                    log("[BSTRAP] [initFS] IsCatHere encountered an error whilst updating information file, the specific error occurred:" & Environment.NewLine & ex.Message)
                     inc(100)
                     Return False
                 End Try
