@@ -220,11 +220,7 @@ Public Class vInstaller
         End If
         curinstprogress("[CGUI] [SetupZ3] [CVI] 80% complete.")
         IncreaseProgress(10)
-        Try
-            My.Computer.FileSystem.WriteAllBytes(instfl, My.Resources.CoreGUI_PRIV, False)
-        Catch ex As Exception
-            Throw
-        End Try
+        My.Computer.FileSystem.WriteAllBytes(instfl, My.Resources.CoreGUI_PRIV, False)
 
         curinstprogress("[CGUI] [SetupZ3] [CVI] 100% complete.")
         curinstprogress("[CGUI] [SetupZ3] [CVI] Waiting for session host to perform the next action.")
