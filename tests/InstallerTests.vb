@@ -1,5 +1,3 @@
-Imports CoreGUI_Unattended_Installer_v123230
-
 Public Class ProgramTests
     <Fact>
     Sub RunsTheThreeStepsInOrderAndEnds()
